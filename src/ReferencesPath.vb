@@ -149,16 +149,17 @@ Public Class ReferencesPath
 
     Private Sub btnGetDirNameCU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetDirNameCU.Click
         'Open file dialog is used so the user is actually selecting a file in the desired directory.
-        'However, since the InStrRev will return everything up to the last \ in the string ie C:\Example\ the actual file name is never returned.
+        'However, since the InStrRev will return everything up to the last directory separator in the string ie C:\Example\ the actual file name is never returned.
 
         Try
             ofdGetDirectory.ShowDialog()
             Dim sTmp As String = ofdGetDirectory.FileName
-            ' InStrRev gives the 1-based position of the last "\", which used as a 0-based index
-            ' keeps the backslash. Example: "C:\Example\a.dll" (16 chars) has the last "\" at 11,
+            ' InStrRev gives the 1-based position of the last directory separator ("\" on Windows, "/"
+            ' elsewhere), which used as a 0-based index keeps the separator. Example: "C:\Example\a.dll"
+            ' (16 chars) has the last "\" at 11,
             ' so Remove(11, 5) leaves "C:\Example\". An empty FileName gives Remove(0, 0) and an
             ' empty box, which disables Add.
-            sTmp = sTmp.Remove(InStrRev(sTmp, "\"), (sTmp.Length - InStrRev(sTmp, "\")))
+            sTmp = sTmp.Remove(InStrRev(sTmp, IO.Path.DirectorySeparatorChar), (sTmp.Length - InStrRev(sTmp, IO.Path.DirectorySeparatorChar)))
             tbDirNameCU.Text = sTmp
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -189,8 +190,9 @@ Public Class ReferencesPath
         'Find a good key name to use
         Dim i As Integer
         ' Picks the lowest unused suffix from 0 up. With CustomKey0 and CustomKey1 taken, the new
-        ' entry becomes CustomKey2. With only CustomKey1 taken, it becomes CustomKey0.
-        While keysCU.ContainsValue(defaultKeyName & i)
+        ' entry becomes CustomKey2. With only CustomKey1 taken, it becomes CustomKey0. A name is taken
+        ' whatever its case, as key names are case-insensitive and may be listed back in lower case.
+        While keysCU.Values.Cast(Of String).Contains(defaultKeyName & i, StringComparer.OrdinalIgnoreCase)
             i = i + 1
         End While
 
@@ -273,12 +275,12 @@ Public Class ReferencesPath
 
     Private Sub btnGetDirNameAU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetDirNameAU.Click
         'Open file dialog is used so the user is actually selecting a file in the desired directory.
-        'However, since the InStrRev will return everything up to the last \ in the string ie C:\Example\ the actual file name is never returned.
+        'However, since the InStrRev will return everything up to the last directory separator in the string ie C:\Example\ the actual file name is never returned.
 
         Try
             ofdGetDirectory.ShowDialog()
             Dim sTmp As String = ofdGetDirectory.FileName
-            sTmp = sTmp.Remove(InStrRev(sTmp, "\"), (sTmp.Length - InStrRev(sTmp, "\")))
+            sTmp = sTmp.Remove(InStrRev(sTmp, IO.Path.DirectorySeparatorChar), (sTmp.Length - InStrRev(sTmp, IO.Path.DirectorySeparatorChar)))
             tbDirNameAU.Text = sTmp
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -305,7 +307,7 @@ Public Class ReferencesPath
 
         'Find a good key name to use
         Dim i As Integer
-        While keysAU.ContainsValue(defaultKeyName & i)
+        While keysAU.Values.Cast(Of String).Contains(defaultKeyName & i, StringComparer.OrdinalIgnoreCase)
             i = i + 1
         End While
 
