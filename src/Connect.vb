@@ -70,6 +70,7 @@ Public Class Connect
         Try
             Dim form As New ReferencesPath()
             form.ShowDialog()
+            form.Dispose()
 
         Catch ex As Exception
             ' Errors are shown to the developer rather than passed back to the IDE.

@@ -93,16 +93,22 @@ Public Class ReferencesPath
         Dim AUVal, CUVal As String
         Dim i As Integer
         Dim subkeys As String() 'In order to fill the hashtable with every key
+        Dim TempKey As RegistryKey
 
-        ' The empty Catch keeps the form loading. The list box keeps whatever was added before an
-        ' exception, such as one from a duplicate or missing default value.
+        ' The empty Catch keeps the form loading when a key cannot be read.
         Try 'This might fail if a user does not have the rights to access/create a key in HKEY_Local_Machine
             subkeys = AllUsersReg.GetSubKeyNames 'gets the names of the subkeys in AllUsersReg
             For i = 0 To subkeys.Length - 1
-                ' Each folder is stored as the default (unnamed) value of its own subkey.
-                AUVal = AllUsersReg.OpenSubKey(subkeys(i)).GetValue("") 'The (default)[empty attribute] represents the value
-                keysAU.Add(AUVal, subkeys(i))
-                lbRefPathsAU.Items.Add(AUVal)
+                ' Each folder is stored as the default (unnamed) value of its own subkey. A subkey
+                ' without one, or with a folder already listed in another case, is skipped, and the
+                ' rest still load.
+                TempKey = AllUsersReg.OpenSubKey(subkeys(i))
+                AUVal = TempKey.GetValue("") 'The (default)[empty attribute] represents the value
+                TempKey.Close()
+                If AUVal IsNot Nothing AndAlso Not keysAU.ContainsKey(AUVal) Then
+                    keysAU.Add(AUVal, subkeys(i))
+                    lbRefPathsAU.Items.Add(AUVal)
+                End If
             Next
         Catch
         End Try
@@ -110,9 +116,13 @@ Public Class ReferencesPath
         Try
             subkeys = CurUserReg.GetSubKeyNames 'gets the names of the subkeys in CurUserReg
             For i = 0 To subkeys.Length - 1
-                CUVal = CurUserReg.OpenSubKey(subkeys(i)).GetValue("")
-                keysCU.Add(CUVal, subkeys(i))
-                lbRefPathsCU.Items.Add(CUVal)
+                TempKey = CurUserReg.OpenSubKey(subkeys(i))
+                CUVal = TempKey.GetValue("")
+                TempKey.Close()
+                If CUVal IsNot Nothing AndAlso Not keysCU.ContainsKey(CUVal) Then
+                    keysCU.Add(CUVal, subkeys(i))
+                    lbRefPathsCU.Items.Add(CUVal)
+                End If
             Next
         Catch
         End Try
@@ -234,6 +244,7 @@ Public Class ReferencesPath
         If Not PermissionGranted("CU") Then Exit Sub
 
         btnRemoveCU.Enabled = False
+        btnUpdateCU.Enabled = False 'nothing stays selected to update
 
         ' Removes by the selected text, so the dictionary and list box must hold the same strings.
         keysCU.Remove(lbRefPathsCU.SelectedItem)
@@ -340,6 +351,7 @@ Public Class ReferencesPath
         If Not PermissionGranted("AU") Then Exit Sub
 
         btnRemoveAU.Enabled = False
+        btnUpdateAU.Enabled = False 'nothing stays selected to update
 
         keysAU.Remove(lbRefPathsAU.SelectedItem)
         lbRefPathsAU.Items.Remove(lbRefPathsAU.Items(lbRefPathsAU.SelectedIndex))
@@ -408,6 +420,7 @@ Public Class ReferencesPath
                 For Each TempValName In lbRefPathsAU.Items
                     TempKey = AllUsersReg.CreateSubKey(keysAU(TempValName))
                     TempKey.SetValue("", TempValName)
+                    TempKey.Close()
                 Next
                 ModifiedAU = False
                 ' Set only after a save has written something. Closing uses it to show the restart
@@ -423,6 +436,7 @@ Public Class ReferencesPath
                 For Each TempValName In lbRefPathsCU.Items
                     newsubkey = CurUserReg.CreateSubKey(keysCU(TempValName))
                     newsubkey.SetValue("", TempValName)
+                    newsubkey.Close()
                 Next
                 ModifiedCU = False
                 ModifiedReg = True

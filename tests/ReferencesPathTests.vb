@@ -54,6 +54,11 @@ Public Class ReferencesPathTests
 
     <Fact>
     Public Sub OpeningListsTheFoldersOfBothHivesAndSelectingShowsTheFullKeyName()
+        For Each hive In {Registry.LocalMachine, Registry.CurrentUser}
+            For Each name In {"blank1", "blank2", "blank3"} 'subkeys with no folder, listed in any order among the rest
+                hive.CreateSubKey(KeyName & "\" & name).Close()
+            Next
+        Next
         Store(Registry.LocalMachine, "shared", "/all/")
         Store(Registry.CurrentUser, "mine", "/me/")
         Using dialog = Open()
@@ -117,14 +122,22 @@ Public Class ReferencesPathTests
     End Sub
 
     <Fact>
-    Public Sub RemoveDropsTheSelectedFolder()
+    Public Sub RemoveDropsTheSelectedFolderAndLeavesNothingToUpdate()
         Store(Registry.LocalMachine, "a", "/a/")
         Store(Registry.LocalMachine, "b", "/b/")
+        Store(Registry.CurrentUser, "c", "/c/")
         Using dialog = Open()
             dialog.lbRefPathsAU.SelectedItem = "/a/"
+            dialog.tbDirNameAU.Text = "/typed/"
             dialog.btnRemoveAU.PerformClick()
             Assert.Equal({"/b/"}, Listed(dialog.lbRefPathsAU))
             Assert.Equal("", dialog.lblRegKeyAU.Text)
+            Assert.False(dialog.btnUpdateAU.Enabled)
+            dialog.tcAssemLoc.SelectedTab = dialog.tpCurrUsers
+            dialog.lbRefPathsCU.SelectedIndex = 0
+            dialog.tbDirNameCU.Text = "/typed/"
+            dialog.btnRemoveCU.PerformClick()
+            Assert.False(dialog.btnUpdateCU.Enabled)
         End Using
     End Sub
 
