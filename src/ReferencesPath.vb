@@ -63,13 +63,13 @@ Public Class ReferencesPath
         End Try
         If CurUserReg Is Nothing Then
             CurUserReg = Registry.CurrentUser.CreateSubKey(KeyExpression)
-            MsgBox("Could not find references path registry keys for the current user.  You will not be able to make changes to the registry.", 64, "Key Not Found")
+            MsgBox("Could not find references path registry keys for the current user.  You will not be able to make changes to the registry.", MsgBoxStyle.Information, "Key Not Found")
             CURegExists = False
         Else
             CURegExists = True
         End If
         If AllUsersReg Is Nothing Then
-            MsgBox("Could not find references path registry keys for all users.  You will not be able to make changes to the registry.", 64, "Key Not Found")
+            MsgBox("Could not find references path registry keys for all users.  You will not be able to make changes to the registry.", MsgBoxStyle.Information, "Key Not Found")
             AURegExists = False
         Else
             AURegExists = True
@@ -270,7 +270,7 @@ Public Class ReferencesPath
     Private Sub tbDirNameCU_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbDirNameCU.KeyPress
         ' Enter adds the typed folder. When the box is empty, Add is disabled and the click does
         ' nothing. Handled stops the text box from also processing the key.
-        If (Char.ToString(e.KeyChar) = Chr(13) & Chr(10)) Or (Char.ToString(e.KeyChar) = vbCrLf) Or (e.KeyChar = Chr(13)) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnAddCU.PerformClick()
             e.Handled = True
         End If
@@ -278,7 +278,7 @@ Public Class ReferencesPath
 
     Private Sub lbRefPathsCU_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lbRefPathsCU.KeyPress
         ' Backspace in the list removes the selected entry, subject to the same permission check.
-        If e.KeyChar = Chr(8) Then 'Chr(8) = backspace
+        If e.KeyChar = ControlChars.Back Then
             btnRemoveCU.PerformClick()
             e.Handled = True
         End If
@@ -372,14 +372,14 @@ Public Class ReferencesPath
     End Sub
 
     Private Sub tbDirNameAU_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbDirNameAU.KeyPress
-        If (Char.ToString(e.KeyChar) = Chr(13) & Chr(10)) Or (Char.ToString(e.KeyChar) = vbCrLf) Or (e.KeyChar = Chr(13)) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnAddAU.PerformClick()
             e.Handled = True
         End If
     End Sub
 
     Private Sub lbRefPathsAU_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lbRefPathsAU.KeyPress
-        If e.KeyChar = Chr(8) Then 'Chr(8) = backspace
+        If e.KeyChar = ControlChars.Back Then
             btnRemoveAU.PerformClick()
             e.Handled = True
         End If
@@ -392,8 +392,7 @@ Public Class ReferencesPath
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         If ModifiedCU Or ModifiedAU Then
-            ' 6 is the value of MsgBoxResult.Yes.
-            If MsgBox("Would you like to save your changes?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Save Changes") = 6 Then
+            If MsgBox("Would you like to save your changes?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Save Changes") = MsgBoxResult.Yes Then
                 saveChanges()
             Else
                 ModifiedCU = False
