@@ -132,8 +132,8 @@ Public Class ReferencesPath
     ''' Returns True only for "AU" or "CU" when that hive's key was opened and can be written. Any
     ''' other argument returns False without a message.
     ''' </summary>
-    Private Function PermissionGranted(ByVal [of] As String) As Boolean
-        Select Case [of]
+    Private Function PermissionGranted(ByVal hive As String) As Boolean
+        Select Case hive
             Case "AU"
                 If AUPermission And AURegExists Then
                     Return True
@@ -224,12 +224,12 @@ Public Class ReferencesPath
         If Not PermissionGranted("CU") Then Exit Sub
 
         ' The edited entry keeps its existing subkey name, so only its value changes on save.
-        Dim TempStr As String = keysCU(lbRefPathsCU.SelectedItem)
+        Dim subkeyName As String = keysCU(lbRefPathsCU.SelectedItem)
         Try
             ' Adding the new path before removing the old one means a duplicate throws while the
             ' old entry is still intact. A change of case only also throws, because the keys are
             ' lowercased.
-            keysCU.Add(tbDirNameCU.Text, TempStr)
+            keysCU.Add(tbDirNameCU.Text, subkeyName)
             keysCU.Remove(lbRefPathsCU.SelectedItem)
             lbRefPathsCU.Items(lbRefPathsCU.SelectedIndex) = tbDirNameCU.Text 'updates the values in the list box
             tbDirNameCU.Clear()
@@ -335,9 +335,9 @@ Public Class ReferencesPath
     Private Sub btnUpdateAU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateAU.Click
         If Not PermissionGranted("AU") Then Exit Sub
 
-        Dim TempStr As String = keysAU(lbRefPathsAU.SelectedItem)
+        Dim subkeyName As String = keysAU(lbRefPathsAU.SelectedItem)
         Try
-            keysAU.Add(tbDirNameAU.Text, TempStr)
+            keysAU.Add(tbDirNameAU.Text, subkeyName)
             keysAU.Remove(lbRefPathsAU.SelectedItem)
             lbRefPathsAU.Items(lbRefPathsAU.SelectedIndex) = tbDirNameAU.Text 'updates the values in the list box
             tbDirNameAU.Clear()
@@ -404,7 +404,7 @@ Public Class ReferencesPath
     End Sub
 
     Private Sub saveChanges()
-        Dim TempValName As String
+        Dim folderPath As String
         Dim TempKey As RegistryKey
         Dim subkey As String
         Dim newsubkey As RegistryKey
@@ -416,9 +416,9 @@ Public Class ReferencesPath
                 For Each subkey In AllUsersReg.GetSubKeyNames
                     AllUsersReg.DeleteSubKey(subkey)
                 Next
-                For Each TempValName In lbRefPathsAU.Items
-                    TempKey = AllUsersReg.CreateSubKey(keysAU(TempValName))
-                    TempKey.SetValue("", TempValName)
+                For Each folderPath In lbRefPathsAU.Items
+                    TempKey = AllUsersReg.CreateSubKey(keysAU(folderPath))
+                    TempKey.SetValue("", folderPath)
                     TempKey.Close()
                 Next
                 ModifiedAU = False
@@ -432,9 +432,9 @@ Public Class ReferencesPath
                 For Each subkey In CurUserReg.GetSubKeyNames
                     CurUserReg.DeleteSubKey(subkey)
                 Next
-                For Each TempValName In lbRefPathsCU.Items
-                    newsubkey = CurUserReg.CreateSubKey(keysCU(TempValName))
-                    newsubkey.SetValue("", TempValName)
+                For Each folderPath In lbRefPathsCU.Items
+                    newsubkey = CurUserReg.CreateSubKey(keysCU(folderPath))
+                    newsubkey.SetValue("", folderPath)
                     newsubkey.Close()
                 Next
                 ModifiedCU = False
