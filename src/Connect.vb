@@ -35,12 +35,9 @@ Public Class Connect
 		If connectMode = ext_ConnectMode.ext_cm_UISetup Then
 
 			Dim cmd As EnvDTE.Command
-			Dim objAddIn As EnvDTE.AddIn
-
-			objAddIn = CType(addInInst, EnvDTE.AddIn)
 
 			Try
-				cmd = applicationObject.Commands.AddNamedCommand(objAddIn, _
+				cmd = applicationObject.Commands.AddNamedCommand(addInInstance, _
 				"Beta2ModifyReferencesPathAddIn", "Modify References Path", _
 				"Executes the Modify References Path Add-In", True, 0, Nothing, _
 				vsCommandStatus.vsCommandStatusSupported + vsCommandStatus.vsCommandStatusEnabled)
